@@ -274,7 +274,7 @@ Public Class MasterPage_Home
             AppGlobal.ClearWebsiteProfileProperties(Profile)
             System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/Step1.aspx")
         Else
-            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/login.aspx")
+            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/Login.aspx")
         End If
     End Sub
 
@@ -282,7 +282,7 @@ Public Class MasterPage_Home
         ' Signed-in users go to their dashboard. Visitors go to the home page, not to login.
         If Request.IsAuthenticated Then
             AppGlobal.ClearWebsiteProfileProperties(Profile)
-            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/user/dashboard.aspx")
+            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/User/Dashboard.aspx")
         Else
             System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/PelleNo.aspx")
         End If
@@ -305,7 +305,7 @@ Public Class MasterPage_Home
         If Request.IsAuthenticated Then
             System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/Step1.aspx")
         Else
-            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/login.aspx")
+            System.Web.HttpContext.Current.Response.Redirect("~/Obsalia/Login.aspx")
         End If
     End Sub
 
