@@ -16,8 +16,9 @@ Public Class FileProfileProvider
 
     Public Overrides Function GetPropertyValues(ByVal context As SettingsContext, ByVal collection As SettingsPropertyCollection) As SettingsPropertyValueCollection
         Dim stored As New Dictionary(Of String, String)
-        If File.Exists(FileOf(context)) Then
-            For Each line As String In File.ReadAllLines(FileOf(context))
+        Dim profileFile As String = FileOf(context)
+        If File.Exists(profileFile) Then
+            For Each line As String In File.ReadAllLines(profileFile)
                 Dim parts() As String = line.Split(New Char() {"="c}, 2)
                 stored(parts(0)) = parts(1)
             Next
