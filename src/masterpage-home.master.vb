@@ -189,43 +189,43 @@ Public Class MasterPage_Home
     ''' <param name="e"></param>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim sPageTitle As String = String.Empty
-        Dim sandtiType As String = String.Empty
+        Dim sUrl As String = String.Empty
 
         If Request.IsAuthenticated Then
         End If
 
         ' The whole URL is lowercased, query string included, so the Contains tests below ignore
         ' case. A query string holding one of these paths can also trigger a highlight.
-        sandtiType = Web.HttpContext.Current.Request.Url.ToString().ToLower()
+        sUrl = Web.HttpContext.Current.Request.Url.ToString().ToLower()
 
         ' Select Case True runs only the first case whose test is true, so order matters when a
         ' URL could match more than one path. Reports and admin pages match cases with no body, so
         ' no menu button is highlighted there.
         Select Case True
-            Case sandtiType.Contains("/user/dashboard.aspx")
+            Case sUrl.Contains("/user/dashboard.aspx")
                 btnMyRewardCenter.CssClass = "btnOn"
 
-            Case sandtiType.Contains("/pelleno.aspx")
+            Case sUrl.Contains("/pelleno.aspx")
                 btnHome.CssClass = "btnOn"
 
             ' All rebate submission pages highlight the same button. A new page in that flow needs
             ' its path added here.
-            Case sandtiType.Contains("/step1.aspx"), _
-                sandtiType.Contains("/step2.aspx"), _
-                sandtiType.Contains("/step3.aspx"), _
-                sandtiType.Contains("/mailfaxreceipt.aspx"), _
-                sandtiType.Contains("/onlinereceipt.aspx")
+            Case sUrl.Contains("/step1.aspx"), _
+                sUrl.Contains("/step2.aspx"), _
+                sUrl.Contains("/step3.aspx"), _
+                sUrl.Contains("/mailfaxreceipt.aspx"), _
+                sUrl.Contains("/onlinereceipt.aspx")
                 btnSubmitReward.CssClass = "btnOn"
 
-            Case sandtiType.Contains("/contactus.aspx")
+            Case sUrl.Contains("/contactus.aspx")
                 btnContactUs.CssClass = "btnOn"
 
-            Case sandtiType.Contains("/faq.aspx")
+            Case sUrl.Contains("/faq.aspx")
                 btnFAQ.CssClass = "btnOn"
 
-            Case sandtiType.Contains("/reports/")
+            Case sUrl.Contains("/reports/")
 
-            Case sandtiType.Contains("/admin/")
+            Case sUrl.Contains("/admin/")
 
         End Select
     End Sub
